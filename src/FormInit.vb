@@ -319,8 +319,8 @@ ERR1:
         objSmtp.Port = 587
         objSmtp.DeliveryMethod = SmtpDeliveryMethod.Network
 
-        'SMTP 認証が必要な場合
-        objSmtp.Credentials = New NetworkCredential("info@mailer.example", "YOUR_SMTP_PASSWORD")
+        'SMTP 認証が必要な場合（パスワードは設定ファイルの SmtpPassword）
+        objSmtp.Credentials = New NetworkCredential("info@mailer.example", System.Configuration.ConfigurationManager.AppSettings("SmtpPassword"))
 
         ' sending
         Try

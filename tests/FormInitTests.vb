@@ -75,7 +75,10 @@ Public Class FormInitTests
     <Fact>
     Public Sub SendmailDeliversToSmtpServerAndReportsFailure()
         Dim maildir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString())
-        Dim server = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-m aiosmtpd -n -l 127.0.0.1:587 -c aiosmtpd.handlers.Mailbox " & maildir) With {.UseShellExecute = False})
+        ' 送信者の認証には、テストの App.config にある SmtpPassword だけを受け付ける
+        Dim script = "import sys, signal; from aiosmtpd.controller import Controller; from aiosmtpd.handlers import Mailbox; from aiosmtpd.smtp import AuthResult; " &
+            "Controller(Mailbox(sys.argv[1]), hostname='127.0.0.1', port=587, auth_require_tls=False, authenticator=lambda server, session, envelope, mechanism, data: AuthResult(success=data.password == b'password of the tests')).start(); signal.pause()"
+        Dim server = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-c """ & script & """ " & maildir) With {.UseShellExecute = False})
         Try
             For i = 1 To 100
                 Try
