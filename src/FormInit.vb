@@ -25,7 +25,7 @@ Public Class FormInit
         Dim netOk As Boolean = NetworkInterface.GetIsNetworkAvailable()
         If netOk = False Then
 
-            Dim resp As Integer = MsgBox("ネットワークに接続されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+            MsgBox("ネットワークに接続されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
             Exit Sub
 
         End If
@@ -141,7 +141,7 @@ ERR1:
             'メールアドレスチェック
             Dim Mailaddress1 = TextBMailAdress1.Text
             If IsValidMailAddress(Mailaddress1) = False Then
-                Dim resq As Integer = MsgBox("メールアドレスが正しく入力されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+                MsgBox("メールアドレスが正しく入力されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
                 TextBMailAdress1.Focus()
                 TextBMailAdress1.BackColor = Color.DarkSlateGray
                 TextBMailAdress1.ForeColor = Color.White
@@ -152,7 +152,7 @@ ERR1:
 
             Dim Mailaddress2 = TextBMailAdress2.Text
             If IsValidMailAddress(Mailaddress2) = False Then
-                Dim resq As Integer = MsgBox("（再入力）メールアドレスが正しく入力されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+                MsgBox("（再入力）メールアドレスが正しく入力されていません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
                 TextBMailAdress2.Focus()
                 TextBMailAdress2.BackColor = Color.DarkSlateGray
                 TextBMailAdress2.ForeColor = Color.White
@@ -163,7 +163,7 @@ ERR1:
 
             'メールアドレス比較
             If Mailaddress1 <> Mailaddress2 Then
-                Dim resq As Integer = MsgBox("メールアドレスが一致しません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+                MsgBox("メールアドレスが一致しません。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
                 TextBMailAdress2.Focus()
                 TextBMailAdress2.BackColor = Color.DarkSlateGray
                 TextBMailAdress2.ForeColor = Color.White
@@ -192,7 +192,7 @@ ERR1:
         Catch ex As Exception
             TxBLicense.BackColor = Color.DarkSlateGray
             TxBLicense.ForeColor = Color.White
-            Dim resq As Integer = MsgBox("もう一度入力し直してください。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+            MsgBox("もう一度入力し直してください。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
             Exit Sub
         End Try
     End Sub
@@ -326,7 +326,7 @@ ERR1:
         Try
             objSmtp.Send(objMessage)
         Catch ex As Exception
-            Dim res As Integer = MsgBox("メールが送信できませんでした。メールアドレスを確認してください。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
+            MsgBox("メールが送信できませんでした。メールアドレスを確認してください。", MsgBoxStyle.MsgBoxSetForeground + MB_TOPMOST, "Voice Rep 3")
         End Try
 
         objMessage.Dispose()
